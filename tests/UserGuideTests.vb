@@ -22,7 +22,7 @@ Public Class UserGuideTests
 
     <Fact>
     Public Sub EveryPictureThatATopicLoadsIsInImages()
-        Dim names = Directory.GetFiles(Source, "UserGuide*.xaml.vb").Where(Function(f) Not f.EndsWith("UserGuide.6.xaml.vb")).SelectMany(Function(f) Regex.Matches(File.ReadAllText(f), "Images/\w+\.png")).Select(Function(m) m.Value).Distinct().ToList()
+        Dim names = Directory.GetFiles(Source, "UserGuide*.xaml.vb").Where(Function(f) Not f.EndsWith("UserGuide.Sections.xaml.vb")).SelectMany(Function(f) Regex.Matches(File.ReadAllText(f), "Images/\w+\.png")).Select(Function(m) m.Value).Distinct().ToList()
         Assert.NotEmpty(names)
         Assert.All(names, Sub(name) Assert.True(File.Exists(Path.Combine(Source, name)), name))
     End Sub
